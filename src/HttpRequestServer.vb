@@ -1,0 +1,88 @@
+Imports System.Threading
+Imports System.Net
+
+''' <summary>
+''' Wraps HttpListener. Each request's body is the UTF-8 text returned by the responder function.
+''' </summary>
+Public NotInheritable Class HttpRequestServer
+
+    Private ReadOnly _listener As HttpListener
+    Private ReadOnly _responderMethod As Func(Of HttpListenerRequest, String)
+
+
+    Public Sub New(prefixes As String(), method As Func(Of HttpListenerRequest, String))
+
+        If Not HttpListener.IsSupported Then
+            Throw New NotSupportedException(StringResources.GetString(-393305749))
+        End If
+
+        ' URI prefixes are required, for example  
+        ' "http://localhost:8080/index/".
+        If prefixes Is Nothing OrElse prefixes.Length = 0 Then
+            Throw New ArgumentException(StringResources.GetString(-393305834))
+        End If
+
+        ' A responder method is required
+        If method Is Nothing Then
+            Throw New ArgumentException(StringResources.GetString(-393305851))
+        End If
+
+
+        ' Create a listener And add the prefixes.
+        _listener = New HttpListener()
+        For Each s In prefixes
+            _listener.Prefixes.Add(s)
+        Next
+
+        _responderMethod = method
+
+        ' Starting here makes prefix registration errors surface at construction, not when
+        ' listening begins.
+        _listener.Start()
+    End Sub
+
+
+    ' Loop here to begin processing of new requests.
+    Public Sub StartListening()
+
+        ' The outer work item blocks in GetContext. Each context gets its own work item, so a slow
+        ' responder does not hold up accepting the next request.
+        ThreadPool.QueueUserWorkItem(
+            Function(o)
+                Try
+                    While _listener.IsListening
+                        ThreadPool.QueueUserWorkItem(
+                            Function(c)
+                                Dim ctx = TryCast(c, HttpListenerContext)
+                                Try
+                                    Dim rstr = _responderMethod(ctx.Request)
+                                    Dim buf = System.Text.Encoding.UTF8.GetBytes(rstr)
+                                    ' The length is set before writing because headers are sent
+                                    ' with the first write.
+                                    ctx.Response.ContentLength64 = buf.Length
+                                    ctx.Response.OutputStream.Write(buf, 0, buf.Length)
+                                Catch
+                                    ' Ignore ex.
+                                Finally
+                                    ' Closing in Finally ends every response. If the responder
+                                    ' throws, the client gets an empty body with the default
+                                    ' status.
+                                    ctx.Response.OutputStream.Close()
+                                End Try
+                            End Function, _listener.GetContext())
+                    End While
+                Catch
+                    ' Ignore ex.
+                End Try
+            End Function)
+    End Sub
+
+    ''' <summary>
+    ''' Stop makes the pending GetContext throw, which ends the accept loop through its outer catch.
+    ''' </summary>
+    Public Sub StopListening()
+        _listener.[Stop]()
+        _listener.Close()
+    End Sub
+
+End Class
