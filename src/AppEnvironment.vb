@@ -322,4 +322,14 @@ Friend NotInheritable Class AppEnvironment
         GIFT_CARD = 11
     End Enum
 
+    Friend Enum OperatingMode
+        Other = 0
+        Type1 = 1
+        Type2 = 2
+        Type3 = 3
+        Type4 = 4
+        Type6 = 6
+        Type7 = 7
+    End Enum
+
 End Class

@@ -15,6 +15,10 @@ Public NotInheritable Class BackupArchiver
 
     Friend Delegate Sub ProgressChangedHandler(ByVal percent As Integer)
 
+    Friend Sub AddProgressHandler(ByVal handler As ProgressChangedHandler)
+        AddHandler ProgressChanged, handler
+    End Sub
+
     ''' <summary>
     ''' The database step must run first, because it sets workingDirectory and BackupComplete, which
     ''' the later steps rely on.

@@ -20,7 +20,7 @@ Public NotInheritable Class DropboxLoginForm2
         Me.Hide()
 
         Const uid As String = "YOUR_DROPBOX_APP_KEY"
-        Const apk As String = "YOUR_DROPBOX_APP_SECRET"
+        Const apk As String = "http://localhost:8000/"
         '
         Dim Nonce As String = Guid.NewGuid().ToString("N")
         Dim authorizeUri As Uri = DropboxOAuth2Helper.GetAuthorizeUri(OAuthResponseType.Code, uid, apk, Nonce, tokenAccessType:=TokenAccessType.Online)

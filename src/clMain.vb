@@ -139,7 +139,7 @@ Friend NotInheritable Class Startup
 
         'VERIFICA IL TIPO_DI_APPLICAZIONE
         If (AppState.GetApplicationType() = 0) Then
-            Using oFA As New LoginForm()
+            Using oFA As New DropboxLoginForm2()
                 oFA.ShowDialog()
             End Using
         End If
@@ -161,7 +161,7 @@ Friend NotInheritable Class Startup
 
             If result = DialogResult.OK Then
 
-                _cuser = form.GetCUSER()
+                _cuser = form.getUserId()
 
                 If (Not String.IsNullOrWhiteSpace(_cuser)) Then
 
@@ -169,7 +169,7 @@ Friend NotInheritable Class Startup
 
                 End If
 
-                _dbversSrv = form.GetCDBVERSION()
+                _dbversSrv = form.getAccessToken()
 
                 If (Not String.IsNullOrWhiteSpace(_dbversSrv)) Then
 

@@ -1,0 +1,5 @@
+''' <summary>
+''' The status passed to StatusChangedHandler.
+''' </summary>
+Public Class StatusInfo
+End Class
