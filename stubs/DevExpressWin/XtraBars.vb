@@ -66,7 +66,8 @@ Namespace DevExpress.XtraBars.Alerter
             Dim args As New AlertFormLoadEventArgs(f)
             RaiseEvent FormLoad(Me, args)
             Dim area = If(owner IsNot Nothing, Screen.FromControl(owner), Screen.PrimaryScreen).WorkingArea
-            f.Location = New Point(area.Right - f.Width - 8, area.Bottom - f.Height - 8)
+            Dim open = Application.OpenForms.OfType(Of AlertWindow)().Count()
+            f.Location = New Point(area.Right - f.Width - 8, area.Bottom - (f.Height + 8) * (open + 1))
             If Not args.Buttons.PinButton.IsDown Then
                 Dim t As New Timer() With {.Interval = 5000}
                 AddHandler t.Tick, Sub(s, e)

@@ -111,7 +111,7 @@ Namespace DevExpress.XtraLayout
     Public Class TabbedControlGroup
         Inherits BaseLayoutItem
         Public ReadOnly Property TabPages As New LayoutItemCollection()
-        Private selected As LayoutControlGroup
+        Friend selected As LayoutControlGroup
         Friend Tabs As TabControl
 
         Public Property SelectedTabPage As LayoutControlGroup
@@ -189,12 +189,16 @@ Namespace DevExpress.XtraLayout
                     End If
                     If ci.TextVisible AndAlso Not String.IsNullOrEmpty(ci.Text) Then
                         Dim w = If(ci.TextSize.Width > 0, ci.TextSize.Width, TextRenderer.MeasureText(ci.Text, Font).Width)
+                        Dim h = Math.Max(ci.TextSize.Height, 13) + 2
                         Dim x = ci.Control.Left - w - ci.TextToControlDistance
+                        ' Left of the control when there is room, else above it, else not at all.
                         If x >= 0 Then
-                            ci.Caption = New Label() With {.Text = ci.Text, .AutoSize = False, .Size = New Size(w, Math.Max(ci.TextSize.Height, 13) + 2)}
-                            ci.Caption.Location = New Point(x, ci.Control.Top + Math.Max(0, (ci.Control.Height - ci.Caption.Height) \ 2))
-                            container.Controls.Add(ci.Caption)
+                            ci.Caption = New Label() With {.Text = ci.Text, .AutoSize = False, .Size = New Size(w, h)}
+                            ci.Caption.Location = New Point(x, ci.Control.Top + Math.Max(0, (ci.Control.Height - h) \ 2))
+                        ElseIf ci.Control.Top - h >= 0 Then
+                            ci.Caption = New Label() With {.Text = ci.Text, .AutoSize = False, .Size = New Size(w, h), .Location = New Point(ci.Control.Left, ci.Control.Top - h)}
                         End If
+                        If ci.Caption IsNot Nothing Then container.Controls.Add(ci.Caption)
                     End If
                 ElseIf TypeOf it Is SimpleLabelItem Then
                     Dim si = CType(it, SimpleLabelItem)
@@ -207,7 +211,8 @@ Namespace DevExpress.XtraLayout
                     Dim tc As New TabControl() With {.Location = New Point(org.X + tg.Location.X - shift.X, org.Y + tg.Location.Y - shift.Y), .Size = tg.Size}
                     container.Controls.Add(tc)
                     tc.BringToFront()
-                    Dim pageShift = New Point(shift.X + tc.Left + tc.DisplayRectangle.X, shift.Y + tc.Top + tc.DisplayRectangle.Y)
+                    ' Page content starts about 8 px right of and 23 px below the tab control's top-left.
+                    Dim pageShift = New Point(shift.X + tc.Left + 8, shift.Y + tc.Top + 23)
                     For Each pg In tg.TabPages
                         Dim g = TryCast(pg, LayoutControlGroup)
                         If g Is Nothing Then Continue For
@@ -218,7 +223,7 @@ Namespace DevExpress.XtraLayout
                         Place(g, g.Page, pageShift, New Point(org.X + tg.Location.X + 12, org.Y + tg.Location.Y + 35))
                     Next
                     tg.Tabs = tc
-                    tg.SelectedTabPage = tg.SelectedTabPage
+                    tg.SelectedTabPage = tg.selected
                 ElseIf TypeOf it Is LayoutControlGroup Then
                     Dim g = CType(it, LayoutControlGroup)
                     Place(g, container, shift, New Point(org.X + g.Location.X, org.Y + g.Location.Y))

@@ -61,14 +61,17 @@ Namespace Dropbox.Api
 
         ''' <summary>
         ''' The user approves at once: the address is the redirect address with a new code and the
-        ''' state, as the browser would be sent there.
+        ''' state, as the browser would be sent there. It is also written to standard output, for
+        ''' opening it where no browser can be started.
         ''' </summary>
         Public Shared Function GetAuthorizeUri(ByVal responseType As OAuthResponseType, ByVal clientId As String, ByVal redirectUri As String, Optional ByVal state As String = Nothing, Optional ByVal tokenAccessType As TokenAccessType = TokenAccessType.Legacy) As Uri
             Dim code As String = Guid.NewGuid().ToString("N")
             SyncLock issuedCodes
                 issuedCodes(code) = redirectUri
             End SyncLock
-            Return New Uri(redirectUri & "?code=" & code & "&state=" & Uri.EscapeDataString(If(state, String.Empty)))
+            Dim address As New Uri(redirectUri & "?code=" & code & "&state=" & Uri.EscapeDataString(If(state, String.Empty)))
+            Console.WriteLine("Dropbox stand-in: authorize at " & address.AbsoluteUri)
+            Return address
         End Function
 
         ''' <summary>
