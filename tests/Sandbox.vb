@@ -1,0 +1,32 @@
+Imports System.IO
+
+''' <summary>
+''' Each test starts from an empty home (the runsettings point HOME and the Dropbox stand-in's
+''' folder under /tmp/synoTro-tests) with no data layer set.
+''' </summary>
+Friend NotInheritable Class Sandbox
+
+    Friend Shared ReadOnly DropboxRoot As String = Environment.GetEnvironmentVariable("DROPBOX_STANDIN_ROOT")
+
+    Friend Shared Sub Reset()
+        For Each folder As String In {Environment.GetEnvironmentVariable("HOME"), DropboxRoot}
+            If Directory.Exists(folder) Then Directory.Delete(folder, True)
+            Directory.CreateDirectory(folder)
+        Next
+        DevExpress.Xpo.XpoDefault.DataLayer = Nothing
+    End Sub
+
+    ''' <summary>
+    ''' The agent's database as the first start leaves it, set as the default data layer.
+    ''' </summary>
+    Friend Shared Sub Install()
+        Reset()
+        Startup.RecreateDatabase(DatabasePaths.DatabaseConnectionString())
+        DevExpress.Xpo.XpoDefault.DataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(DatabasePaths.DatabaseConnectionString(), DevExpress.Xpo.DB.AutoCreateOption.None)
+    End Sub
+
+    Friend Shared Function Setting(ByVal key As Integer) As String
+        Return SettingsProvider.GetSettings().getValue(StringResources.GetString(key), String.Empty, StringResources.GetString(-393309971))
+    End Function
+
+End Class

@@ -1,0 +1,86 @@
+Imports System.Threading
+
+''' <summary>
+''' Runs the program's UI work on an STA thread of its own and answers, in order, the windows it
+''' opens: each answer waits for a window it matches, acts on it and is done.
+''' </summary>
+Friend NotInheritable Class Ui
+
+    Friend Class Answer
+        Friend ReadOnly Matches As Func(Of Form, Boolean)
+        Friend ReadOnly Act As Action(Of Form)
+
+        Friend Sub New(ByVal matches As Func(Of Form, Boolean), ByVal act As Action(Of Form))
+            Me.Matches = matches
+            Me.Act = act
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A message box, answered with the button of that text (OK, Yes, Abort...).
+    ''' </summary>
+    Friend Shared Function Box(ByVal button As String, Optional ByVal seen As List(Of String) = Nothing) As Answer
+        Return New Answer(Function(f) f.GetType().Name = "MessageBoxForm",
+                          Sub(f)
+                              If seen IsNot Nothing Then seen.Add(f.Text)
+                              f.Controls.OfType(Of Button)().First(Function(b) b.Text = button).PerformClick()
+                          End Sub)
+    End Function
+
+    Friend Shared Function Window(Of T As Form)(ByVal act As Action(Of T)) As Answer
+        Return New Answer(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T)))
+    End Function
+
+    ''' <summary>
+    ''' Runs the work and fails when it throws, when it outlasts the timeout, or when an answer was
+    ''' never used.
+    ''' </summary>
+    Friend Shared Sub Run(ByVal work As Action, ParamArray answers As Answer())
+        Dim pending As New Queue(Of Answer)(answers)
+        Dim failure As Exception = Nothing
+        Dim thread As New Thread(
+            Sub()
+                Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
+                AddHandler timer.Tick,
+                    Sub()
+                        If pending.Count = 0 Then Return
+                        Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso pending.Peek().Matches(f))
+                        If top IsNot Nothing Then
+                            Try
+                                pending.Dequeue().Act(top)
+                            Catch ex As Exception
+                                failure = ex
+                            End Try
+                        End If
+                    End Sub
+                timer.Start()
+                Try
+                    work()
+                Catch ex As Exception
+                    failure = ex
+                Finally
+                    timer.Dispose()
+                End Try
+            End Sub)
+        thread.SetApartmentState(ApartmentState.STA)
+        thread.Start()
+        If Not thread.Join(TimeSpan.FromSeconds(90)) Then
+            thread.Abort()
+            Throw New TimeoutException("The UI work did not end; answers left: " & pending.Count)
+        End If
+        If failure IsNot Nothing Then Throw New Exception("The UI work failed", failure)
+        Assert.True(pending.Count = 0, "Windows that never came: " & pending.Count)
+    End Sub
+
+    ''' <summary>
+    ''' Lets the window's own timers and events run for a while without blocking it.
+    ''' </summary>
+    Friend Shared Sub Pump(ByVal milliseconds As Integer)
+        Dim until As DateTime = DateTime.Now.AddMilliseconds(milliseconds)
+        While DateTime.Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+    End Sub
+
+End Class
