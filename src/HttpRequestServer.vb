@@ -8,6 +8,7 @@ Public NotInheritable Class HttpRequestServer
 
     Private ReadOnly _listener As HttpListener
     Private ReadOnly _responderMethod As Func(Of HttpListenerRequest, String)
+    Private _inFlight As Integer
 
 
     Public Sub New(prefixes As String(), method As Func(Of HttpListenerRequest, String))
@@ -54,6 +55,7 @@ Public NotInheritable Class HttpRequestServer
                         ThreadPool.QueueUserWorkItem(
                             Function(c)
                                 Dim ctx = TryCast(c, HttpListenerContext)
+                                Interlocked.Increment(_inFlight)
                                 Try
                                     Dim rstr = _responderMethod(ctx.Request)
                                     Dim buf = System.Text.Encoding.UTF8.GetBytes(rstr)
@@ -68,6 +70,7 @@ Public NotInheritable Class HttpRequestServer
                                     ' throws, the client gets an empty body with the default
                                     ' status.
                                     ctx.Response.OutputStream.Close()
+                                    Interlocked.Decrement(_inFlight)
                                 End Try
                             End Function, _listener.GetContext())
                     End While
@@ -79,10 +82,16 @@ Public NotInheritable Class HttpRequestServer
 
     ''' <summary>
     ''' Stop makes the pending GetContext throw, which ends the accept loop through its outer catch.
+    ''' It also aborts the responses still being written, so it waits, off the caller's thread, up
+    ''' to two seconds for them: a responder may itself close the dialog that stops this listener
+    ''' (under Mono, closing events run on the thread that sets DialogResult).
     ''' </summary>
     Public Sub StopListening()
-        _listener.[Stop]()
-        _listener.Close()
+        Task.Run(Sub()
+                     SpinWait.SpinUntil(Function() _inFlight = 0, 2000)
+                     _listener.[Stop]()
+                     _listener.Close()
+                 End Sub)
     End Sub
 
 End Class

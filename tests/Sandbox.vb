@@ -14,6 +14,12 @@ Friend NotInheritable Class Sandbox
             Directory.CreateDirectory(folder)
         Next
         DevExpress.Xpo.XpoDefault.DataLayer = Nothing
+        ' The program's handler of UI-thread errors, once, as Startup.Main registers it.
+        Dim handler = DirectCast([Delegate].CreateDelegate(GetType(Threading.ThreadExceptionEventHandler), GetType(Startup).GetMethod("UIThreadException", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)), Threading.ThreadExceptionEventHandler)
+        For i As Integer = 1 To 10
+            RemoveHandler Application.ThreadException, handler
+        Next
+        AddHandler Application.ThreadException, handler
     End Sub
 
     ''' <summary>

@@ -46,11 +46,16 @@ Friend NotInheritable Class Ui
                         If pending.Count = 0 Then Return
                         Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso pending.Peek().Matches(f))
                         If top IsNot Nothing Then
-                            Try
-                                pending.Dequeue().Act(top)
-                            Catch ex As Exception
-                                failure = ex
-                            End Try
+                            ' Posted, so the tick ends at once: a busy timer does not tick again.
+                            Dim answer As Answer = pending.Dequeue()
+                            top.BeginInvoke(New MethodInvoker(
+                                Sub()
+                                    Try
+                                        answer.Act(top)
+                                    Catch ex As Exception
+                                        failure = ex
+                                    End Try
+                                End Sub))
                         End If
                     End Sub
                 timer.Start()
