@@ -36,3 +36,23 @@ Friend NotInheritable Class Sandbox
     End Function
 
 End Class
+
+''' <summary>
+''' The shop program's files that a backup takes: its database, L*.LOG files in two log folders
+''' and a printed PDF.
+''' </summary>
+Friend NotInheritable Class ShopData
+
+    Friend Shared Function Create(ByVal databaseBytes As Byte()) As String
+        Directory.CreateDirectory(AppEnvironment.GetDataRootPath())
+        File.WriteAllBytes(AppEnvironment.GetDatabaseFilePath(), databaseBytes)
+        For Each folder As String In {"Cassa1", "Cassa2"}
+            Directory.CreateDirectory(Path.Combine(AppEnvironment.GetDataSubfolderPath(), folder))
+            File.WriteAllText(Path.Combine(AppEnvironment.GetDataSubfolderPath(), folder, "L" & folder & ".LOG"), "log of " & folder)
+        Next
+        File.WriteAllText(Path.Combine(AppEnvironment.GetDataSubfolderPath(), "Z.LOG"), "not a log folder")
+        File.WriteAllText(Path.Combine(PrintFolders.GetBaseFolder(), "FATTURA1.PDF"), "%PDF-1.4")
+        Return AppEnvironment.GetDatabaseFilePath()
+    End Function
+
+End Class

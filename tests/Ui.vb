@@ -1,8 +1,10 @@
+Imports System.Collections.Concurrent
 Imports System.Threading
 
 ''' <summary>
-''' Runs the program's UI work on an STA thread of its own and answers, in order, the windows it
-''' opens: each answer waits for a window it matches, acts on it and is done.
+''' Runs the program's UI work on one STA thread kept for all the tests (Mono's WinForms posts every
+''' await's continuation to the first UI thread) and answers, in order, the windows it opens: each
+''' answer waits for a window it matches, acts on it and is done.
 ''' </summary>
 Friend NotInheritable Class Ui
 
@@ -31,14 +33,27 @@ Friend NotInheritable Class Ui
         Return New Answer(Function(f) TypeOf f Is T, Sub(f) act(DirectCast(f, T)))
     End Function
 
+    Private Shared ReadOnly queue As New BlockingCollection(Of Action)
+    Private Shared uiThread As Thread
+
     ''' <summary>
     ''' Runs the work and fails when it throws, when it outlasts the timeout, or when an answer was
     ''' never used.
     ''' </summary>
     Friend Shared Sub Run(ByVal work As Action, ParamArray answers As Answer())
+        If uiThread Is Nothing Then
+            uiThread = New Thread(Sub()
+                                      For Each item As Action In queue.GetConsumingEnumerable()
+                                          item()
+                                      Next
+                                  End Sub) With {.IsBackground = True}
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.Start()
+        End If
         Dim pending As New Queue(Of Answer)(answers)
         Dim failure As Exception = Nothing
-        Dim thread As New Thread(
+        Dim done As New ManualResetEventSlim()
+        queue.Add(
             Sub()
                 Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
                 AddHandler timer.Tick,
@@ -65,12 +80,10 @@ Friend NotInheritable Class Ui
                     failure = ex
                 Finally
                     timer.Dispose()
+                    done.Set()
                 End Try
             End Sub)
-        thread.SetApartmentState(ApartmentState.STA)
-        thread.Start()
-        If Not thread.Join(TimeSpan.FromSeconds(90)) Then
-            thread.Abort()
+        If Not done.Wait(TimeSpan.FromSeconds(90)) Then
             Throw New TimeoutException("The UI work did not end; answers left: " & pending.Count)
         End If
         If failure IsNot Nothing Then Throw New Exception("The UI work failed", failure)
