@@ -42,18 +42,35 @@ Friend NotInheritable Class Ui
     ''' </summary>
     Friend Shared Sub Run(ByVal work As Action, ParamArray answers As Answer())
         If uiThread Is Nothing Then
-            uiThread = New Thread(Sub()
-                                      For Each item As Action In queue.GetConsumingEnumerable()
-                                          item()
-                                      Next
-                                  End Sub) With {.IsBackground = True}
-            uiThread.SetApartmentState(ApartmentState.STA)
-            uiThread.Start()
+            uiThread = StartThread(Sub()
+                                       For Each item As Action In queue.GetConsumingEnumerable()
+                                           item()
+                                       Next
+                                   End Sub)
         End If
+        Execute(work, answers, AddressOf queue.Add)
+    End Sub
+
+    ''' <summary>
+    ''' The same on a thread of its own, for work that ends the program's message loops with
+    ''' Application.Exit (Mono then leaves that thread's queue quitting).
+    ''' </summary>
+    Friend Shared Sub RunAlone(ByVal work As Action, ParamArray answers As Answer())
+        Execute(work, answers, Sub(body) StartThread(body))
+    End Sub
+
+    Private Shared Function StartThread(ByVal body As Action) As Thread
+        Dim thread As New Thread(Sub() body()) With {.IsBackground = True}
+        thread.SetApartmentState(ApartmentState.STA)
+        thread.Start()
+        Return thread
+    End Function
+
+    Private Shared Sub Execute(ByVal work As Action, ByVal answers As Answer(), ByVal start As Action(Of Action))
         Dim pending As New Queue(Of Answer)(answers)
         Dim failure As Exception = Nothing
         Dim done As New ManualResetEventSlim()
-        queue.Add(
+        start(
             Sub()
                 Dim timer As New System.Windows.Forms.Timer With {.Interval = 200}
                 AddHandler timer.Tick,

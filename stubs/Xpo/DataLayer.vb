@@ -75,6 +75,15 @@ Namespace DevExpress.Xpo
             Return XDocument.Load(_path)
         End Function
 
+        ''' <summary>
+        ''' Line breaks are written as character references, so texts keep their carriage returns.
+        ''' </summary>
+        Private Sub Save(ByVal document As XDocument)
+            Using writer As Xml.XmlWriter = Xml.XmlWriter.Create(_path, New Xml.XmlWriterSettings With {.Indent = True, .NewLineHandling = Xml.NewLineHandling.Entitize})
+                document.Save(writer)
+            End Using
+        End Sub
+
         Private Function GetTable(ByVal document As XDocument, ByVal table As String) As XElement
             Dim found As XElement = document.Root.Elements("Table").FirstOrDefault(Function(t) t.Attribute("Name").Value = table)
             If found Is Nothing Then Throw New InvalidOperationException("Schema correction needed: the table '" & table & "' does not exist.")
@@ -92,7 +101,7 @@ Namespace DevExpress.Xpo
                     If _option = DB.AutoCreateOption.None Then GetTable(document, table)
                     document.Root.Add(New XElement("Table", New XAttribute("Name", table)))
                 Next
-                document.Save(_path)
+                Save(document)
             End SyncLock
         End Sub
 
@@ -114,7 +123,7 @@ Namespace DevExpress.Xpo
                     Function(r) r.Elements("Field").Any(Function(f) f.Attribute("Name").Value = keyField AndAlso f.Value = row(keyField)))
                 Dim element As New XElement("Row", row.Where(Function(pair) pair.Value IsNot Nothing).Select(Function(pair) New XElement("Field", New XAttribute("Name", pair.Key), pair.Value)))
                 If existing Is Nothing Then tableElement.Add(element) Else existing.ReplaceWith(element)
-                document.Save(_path)
+                Save(document)
             End SyncLock
         End Sub
 
