@@ -208,9 +208,9 @@ Namespace DevExpress.LookAndFeel
     ''' <summary>Keeps the chosen skin name; nothing is drawn differently.</summary>
     Public Class UserLookAndFeel
         Public Shared ReadOnly Property [Default] As New UserLookAndFeel()
-        Public ReadOnly Property SkinName As String = ""
+        Private chosenSkin As String = ""
         Public Sub SetSkinStyle(skinName As String)
-            _SkinName = skinName
+            chosenSkin = skinName
         End Sub
     End Class
 End Namespace

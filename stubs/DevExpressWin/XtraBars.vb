@@ -37,7 +37,7 @@ Namespace DevExpress.XtraBars.Alerter
 
     ''' <summary>
     ''' Show opens a small non-modal TopMost window (no taskbar button) at the bottom-right of the screen;
-    ''' it closes by itself after 5 seconds unless the pin button was set down in FormLoad, and on a click.
+    ''' it closes by itself after 5 seconds unless the pin button was set down in FormLoad.
     ''' </summary>
     Public Class AlertControl
         Inherits Component
@@ -59,10 +59,6 @@ Namespace DevExpress.XtraBars.Alerter
             Dim cap As New Label() With {.Text = If(info.Caption, ""), .Font = New Font(f.Font, FontStyle.Bold), .Bounds = New Rectangle(64, 8, 260, 18)}
             Dim body As New Label() With {.Text = text, .Bounds = New Rectangle(64, 28, 260, 60)}
             f.Controls.AddRange(New Control() {pic, cap, body})
-            For Each c As Control In f.Controls
-                AddHandler c.Click, Sub(s, e) f.Close()
-            Next
-            AddHandler f.Click, Sub(s, e) f.Close()
             Dim args As New AlertFormLoadEventArgs(f)
             RaiseEvent FormLoad(Me, args)
             Dim area = If(owner IsNot Nothing, Screen.FromControl(owner), Screen.PrimaryScreen).WorkingArea

@@ -355,40 +355,20 @@ Namespace DevExpress.XtraEditors.Repository
         Public Property PopupFormSize As Size
     End Class
 
-    ''' <summary>Rows are found in DataSource by the ValueMember property (the item itself when ValueMember is empty).</summary>
-    Public Class RepositoryItemLookUpEditBase
+    ''' <summary>
+    ''' The program gives its look-up editors no data source, so no key finds a row.
+    ''' </summary>
+    Public Class RepositoryItemGridLookUpEdit
         Inherits RepositoryItemPopupBase
-        Public Property DataSource As Object
-        Public Property ValueMember As String = ""
-        Protected Function FindRow(key As Object) As Object
-            If DataSource Is Nothing OrElse key Is Nothing Then Return Nothing
-            Dim list = ListBindingHelper.GetList(DataSource)
-            Dim items = TryCast(list, IEnumerable)
-            If items Is Nothing Then Return Nothing
-            For Each row In items
-                Dim v As Object = row
-                If ValueMember <> "" Then
-                    Dim pd = TypeDescriptor.GetProperties(row).Find(ValueMember, True)
-                    If pd Is Nothing Then Continue For
-                    v = pd.GetValue(row)
-                End If
-                If Object.Equals(v, key) Then Return row
-            Next
+        Public Function GetRowByKeyValue(keyValue As Object) As Object
             Return Nothing
         End Function
     End Class
 
-    Public Class RepositoryItemGridLookUpEdit
-        Inherits RepositoryItemLookUpEditBase
-        Public Function GetRowByKeyValue(keyValue As Object) As Object
-            Return FindRow(keyValue)
-        End Function
-    End Class
-
     Public Class RepositoryItemLookUpEdit
-        Inherits RepositoryItemLookUpEditBase
+        Inherits RepositoryItemPopupBase
         Public Function GetDataSourceRowByKeyValue(keyValue As Object) As Object
-            Return FindRow(keyValue)
+            Return Nothing
         End Function
     End Class
 
