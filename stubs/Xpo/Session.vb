@@ -84,7 +84,8 @@ Namespace DevExpress.Xpo
         End Sub
 
         Public Function GetObjectByKey(Of T)(ByVal key As Object) As T
-            Return CType(LoadObjects(GetType(T)).FirstOrDefault(Function(o) Equals(KeyProperty(GetType(T)).GetValue(o), key)), T)
+            Dim keyColumn As PropertyInfo = KeyProperty(GetType(T))
+            Return CType(LoadObjects(GetType(T)).FirstOrDefault(Function(o) Equals(keyColumn.GetValue(o), key)), T)
         End Function
 
         ''' <summary>
@@ -109,21 +110,25 @@ Namespace DevExpress.Xpo
             Return Columns(objectType).First(Function(p) p.IsDefined(GetType(KeyAttribute), True))
         End Function
 
+        Private Shared Function MapKey(ByVal objectType As Type, ByVal key As String) As String
+            Return objectType.FullName & "|" & key
+        End Function
+
         ''' <summary>
         ''' Every object of the class, the ones already loaded in this session kept as they are.
         ''' </summary>
         Friend Function LoadObjects(ByVal objectType As Type) As List(Of Object)
             Dim result As New List(Of Object)
             Dim keyName As String = KeyProperty(objectType).Name
+            Dim objectColumns As PropertyInfo() = Columns(objectType)
             For Each row In Store.SelectRows(objectType.Name)
-                Dim mapKey As String = objectType.FullName & "|" & row(keyName)
                 Dim item As Object = Nothing
-                If Not identityMap.TryGetValue(mapKey, item) Then
+                If Not identityMap.TryGetValue(MapKey(objectType, row(keyName)), item) Then
                     item = Activator.CreateInstance(objectType, Me)
-                    For Each column As PropertyInfo In Columns(objectType)
+                    For Each column As PropertyInfo In objectColumns
                         If row.ContainsKey(column.Name) Then column.SetValue(item, FromText(row(column.Name), column.PropertyType))
                     Next
-                    identityMap(mapKey) = item
+                    identityMap(MapKey(objectType, row(keyName))) = item
                 End If
                 result.Add(item)
             Next
@@ -135,7 +140,7 @@ Namespace DevExpress.Xpo
             Dim row As Dictionary(Of String, String) = Columns(objectType).ToDictionary(Function(p) p.Name, Function(p) ToText(p.GetValue(item)))
             Dim keyName As String = KeyProperty(objectType).Name
             Store.SaveRow(objectType.Name, keyName, row)
-            identityMap(objectType.FullName & "|" & row(keyName)) = item
+            identityMap(MapKey(objectType, row(keyName))) = item
         End Sub
 
         Private Shared Function ToText(ByVal value As Object) As String
