@@ -51,7 +51,7 @@ Friend NotInheritable Class AppState
     ''' </summary>
     Friend Shared Function td() As String
         Try
-            Return CStr((Date.Parse(LicenseServer.Request("expiry")).Date - Today).Days)
+            Return CStr((Date.Parse(tf()).Date - Today).Days)
         Catch ex As Exception
             Return String.Empty
         End Try
