@@ -36,8 +36,7 @@ Public Class BackupTests
                 Ui.Pump(500)
                 f.Close()
             End Sub))
-        Startup.SetPrimaryCode("dbid:account")
-        Ui.Run(Sub() Application.Run(New BackupForm()), answers.ToArray())
+        MainWindowTests.ShowMainWindow(answers.ToArray())
     End Sub
 
     <Fact>

@@ -10,7 +10,10 @@ Public Class MainWindowTests
         End Using
     End Sub
 
-    Private Shared Sub ShowMainWindow(ParamArray answers As Ui.Answer())
+    ''' <summary>
+    ''' The main window as the program runs it once a primary code is stored.
+    ''' </summary>
+    Friend Shared Sub ShowMainWindow(ParamArray answers As Ui.Answer())
         Startup.SetPrimaryCode("dbid:account")
         Ui.Run(Sub() Application.Run(New BackupForm()), answers)
     End Sub
