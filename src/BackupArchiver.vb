@@ -52,8 +52,9 @@ Public NotInheritable Class BackupArchiver
 
         End Try
 
-        ' The second argument becomes the folder inside the archive.
-        filesToBackup.Add(New File_Commessa(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName()), "NegozioFacile2"))
+        ' The second argument becomes the folder inside the archive. Without a database there is no
+        ' copy to add.
+        If File.Exists(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName())) Then filesToBackup.Add(New File_Commessa(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName()), "NegozioFacile2"))
     End Sub
 
     Private Sub processLogs()
@@ -103,7 +104,8 @@ Public NotInheritable Class BackupArchiver
     End Function
 
     Friend Async Function SaveArchiveAsync() As Task
-        ' The file list is built only on the first call or when it is empty; later calls reuse it.
+        ' The file list is built when it is missing or empty. A save empties it, so each call
+        ' builds it anew.
         If filesToBackup Is Nothing Then private_CreaFilesBCK()
         If filesToBackup.Count = 0 Then private_CreaFilesBCK()
         If BackupComplete Then Return
@@ -141,6 +143,7 @@ Public NotInheritable Class BackupArchiver
             Directory.Delete(workingDirectory)
         Catch ex As Exception
         End Try
+        filesToBackup.Clear()
     End Function
 
     Private Sub zipSaveProgress(ByVal sender As Object, ByVal e As Ionic.Zip.SaveProgressEventArgs)

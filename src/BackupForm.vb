@@ -280,9 +280,9 @@ Public NotInheritable Class BackupForm
                                 Return
                             End If
                             ' The offset must equal the bytes already sent, which is chunk size
-                            ' times index. For example, index 3 with 200000-byte chunks gives
-                            ' 600000.
-                            Dim cursor As New Dropbox.Api.Files.UploadSessionCursor(sessionId, CULng(chunkSize * chunkIndex))
+                            ' times index, multiplied as Long. For example, index 3 with
+                            ' 200000-byte chunks gives 600000.
+                            Dim cursor As New Dropbox.Api.Files.UploadSessionCursor(sessionId, CULng(CLng(chunkSize) * chunkIndex))
                             ' The last chunk commits the file. It may be shorter than the others.
                             If chunkIndex = numChunks - 1 Then
                                 Await client.Files.UploadSessionFinishAsync(cursor, New Dropbox.Api.Files.CommitInfo(remotePath, Nothing, True, Nothing, False, Nothing, False), Nothing, chunk)
@@ -305,11 +305,12 @@ Public NotInheritable Class BackupForm
                                 End Try
                             End If
                         End If
-                    Catch ex As Dropbox.Api.ApiException(Of Dropbox.Api.Files.UploadSessionLookupError)
+                    Catch ex As Dropbox.Api.ApiException(Of Dropbox.Api.Files.UploadSessionLookupError) When ex.ErrorResponse.AsIncorrectOffset IsNot Nothing
                         ' On an incorrect-offset reply the server's correct offset realigns the
-                        ' loop. For example, an offset of 600000 with a 200000-byte chunk gives
-                        ' index 3 and a seek to 600000. Continue While skips both the increment
-                        ' and the progress step.
+                        ' loop; any other lookup error is a failure like the others below. For
+                        ' example, an offset of 600000 with a 200000-byte chunk gives index 3 and
+                        ' a seek to 600000. Continue While skips both the increment and the
+                        ' progress step.
                         chunkIndex = CInt(Math.Ceiling(ex.ErrorResponse.AsIncorrectOffset.Value.CorrectOffset / chunkSize))
                         source.Seek(CLng(chunkIndex) * chunkSize, SeekOrigin.Begin)
                         Continue While
@@ -538,6 +539,12 @@ Public NotInheritable Class BackupForm
 
     Private Sub ScheduleStartBackup(ByVal time As TimeSpan)
 
+        ' The previous timer is disposed first, so only one start run stays pending and a time
+        ' already past today still cancels the replaced one.
+        If Me.startTimer IsNot Nothing Then
+            Me.startTimer.Dispose()
+            Me.startTimer = Nothing
+        End If
         Dim current As DateTime = DateTime.Now
         ' Only a time still ahead today is scheduled. For example, 02:00 at 14:00 gives -12 hours,
         ' and nothing is scheduled.
@@ -545,26 +552,21 @@ Public NotInheritable Class BackupForm
         If delay < TimeSpan.Zero Then
             Return
         End If
-        ' The previous timer is disposed so only one start run stays pending.
-        If Me.startTimer IsNot Nothing Then
-            Me.startTimer.Dispose()
-            Me.startTimer = Nothing
-        End If
         ' The period of -1 ms fires the timer only once. A later run is set only by LoadSchedule
         ' or by editing the time. The callback runs on a thread-pool thread.
         Me.startTimer = New System.Threading.Timer(Sub(state As Object) RunScheduledBackup(StringResources.GetString(-393294252)), Nothing, delay, New TimeSpan(0, 0, 0, 0, -1))
     End Sub
     Private Sub ScheduleEndBackup(ByVal time As TimeSpan)
 
+        ' The previous timer is disposed first, so only one end run stays pending.
+        If Me.endTimer IsNot Nothing Then
+            Me.endTimer.Dispose()
+            Me.endTimer = Nothing
+        End If
         Dim current As DateTime = DateTime.Now
         Dim delay As TimeSpan = time - current.TimeOfDay
         If delay < TimeSpan.Zero Then
             Return
-        End If
-        ' The previous timer is disposed so only one end run stays pending.
-        If Me.endTimer IsNot Nothing Then
-            Me.endTimer.Dispose()
-            Me.endTimer = Nothing
         End If
         Me.endTimer = New System.Threading.Timer(Sub(state As Object) RunScheduledBackup(StringResources.GetString(-393294243)), Nothing, delay, New TimeSpan(0, 0, 0, 0, -1))
     End Sub

@@ -96,6 +96,7 @@ Public NotInheritable Class DropboxLoginForm
                     mRefreshToken = response.RefreshToken
                     mAccountId = response.Uid
                     mExpiresAt = response.ExpiresAt
+                    mIsaccessTokenReceived = False
                     ' Setting DialogResult is what closes the modal dialog and lets the caller
                     ' read the tokens.
                     Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -104,8 +105,10 @@ Public NotInheritable Class DropboxLoginForm
 
                 Catch ex As Exception
 
+                    Dim errorHandler As New synoTro.clsErrorHandler(FaildRetriveTokenMessageConst, ex, GenericTitleMessageConst)
+                    errorHandler.handleErrorSilently()
 
-                    Debugger.Break()
+                    If Debugger.IsAttached Then Debugger.Break()
 
                 End Try
 
@@ -137,9 +140,9 @@ Public NotInheritable Class DropboxLoginForm
 
                 Dim cookieAccessToken As String = request.Cookies("access_token").Value
 
-                ' Only access_token is appended as a fragment, so the URL can be read by the same
-                ' parser used for fragment replies.
-                Dim tokenResult = DropboxOAuth2Helper.ParseTokenFragment(New Uri(request.Url.ToString() & "#access_token=" & cookieAccessToken))
+                ' The access_token and the request's state are appended as a fragment, so the URL
+                ' can be read by the same parser used for fragment replies.
+                Dim tokenResult = DropboxOAuth2Helper.ParseTokenFragment(New Uri(request.Url.ToString() & "#access_token=" & cookieAccessToken & "&state=" & request.QueryString.Get("state")))
 
                 If tokenResult.State <> mAuthorizationState Then
 
@@ -174,7 +177,10 @@ Public NotInheritable Class DropboxLoginForm
                     mRefreshToken = tokenResult.RefreshToken
                     mAccountId = tokenResult.Uid
                     mExpiresAt = tokenResult.ExpiresAt
+                    mIsaccessTokenReceived = False
                     Me.DialogResult = Windows.Forms.DialogResult.OK
+
+                    ProcessHTTPRequest = GetSuccessHtml()
 
                 End If
 

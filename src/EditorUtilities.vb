@@ -88,12 +88,16 @@ Public NotInheritable Class EditorUtilities
         Dim tempValue As String = e.Value.ToString
         If Not tempValue.Contains(AppEnvironment.GetCurrencyDecimalSeparator()) Then
 
-            ' With a comma separator, dots become commas, so "12.50" is parsed as "12,50".
+            ' The other mark becomes the separator, so "12.50" is parsed as "12,50" under a comma
+            ' separator and "12,50" as "12.50" under a dot.
             If AppEnvironment.GetCurrencyDecimalSeparator() = "," Then
                 tempValue = tempValue.Replace(".", AppEnvironment.GetCurrencyDecimalSeparator())
+            Else
+                tempValue = tempValue.Replace(",", AppEnvironment.GetCurrencyDecimalSeparator())
             End If
         Else
-            tempValue = tempValue.Replace(",", AppEnvironment.GetCurrencyDecimalSeparator())
+            ' Beside the separator, the other mark only groups thousands and is dropped.
+            tempValue = tempValue.Replace(If(AppEnvironment.GetCurrencyDecimalSeparator() = ",", ".", ","), String.Empty)
         End If
 
         Try

@@ -63,12 +63,14 @@ Public NotInheritable Class HttpRequestServer
                                     ' with the first write.
                                     ctx.Response.ContentLength64 = buf.Length
                                     ctx.Response.OutputStream.Write(buf, 0, buf.Length)
-                                Catch
-                                    ' Ignore ex.
+                                Catch ex As Exception
+                                    ' The failure is recorded, and a client that has no reply yet
+                                    ' gets a server error status.
+                                    Dim errorHandler As New clsErrorHandler("HttpRequestServer", ex)
+                                    errorHandler.handleErrorSilently()
+                                    If ctx.Response.ContentLength64 = 0 Then ctx.Response.StatusCode = 500
                                 Finally
-                                    ' Closing in Finally ends every response. If the responder
-                                    ' throws, the client gets an empty body with the default
-                                    ' status.
+                                    ' Closing in Finally ends every response.
                                     ctx.Response.OutputStream.Close()
                                     Interlocked.Decrement(_inFlight)
                                 End Try

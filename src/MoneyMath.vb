@@ -88,9 +88,9 @@ Public NotInheritable Class MoneyMath
             Case RoundingMode.NearestFiveCents
                 result = Math.Round(value / 0.05D, MidpointRounding.AwayFromZero) * 0.05D
             Case RoundingMode.DownFiveCents
-                ' CLng rounds to whole cents first, then integer division truncates toward zero,
-                ' so 1.27 gives 1.25.
-                result = CDec(CLng(value * 100) \ 5) / 20
+                ' Fix drops the fractional cents first, then integer division truncates toward
+                ' zero, so 1.27 gives 1.25 and 1.2499 gives 1.20.
+                result = CDec(CLng(Fix(value * 100)) \ 5) / 20
             Case Else
                 result = value
         End Select

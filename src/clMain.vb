@@ -240,7 +240,9 @@ Friend NotInheritable Class Startup
 
                     End Try
                 Catch ex As Exception
-
+                    ' A failed update is reported; startup goes on against the old schema.
+                    Dim oError As New clsErrorHandler("CheckAggiornadb", ex)
+                    oError.handleError(True)
                 End Try
             End If
         End If
@@ -264,10 +266,11 @@ Friend NotInheritable Class Startup
             My.Computer.FileSystem.DeleteFile(DatabasePaths.DatabaseFilePath(), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         End If
 
-        Dim dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(DirDB, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
-        Using uow As New DevExpress.Xpo.Session(dl)
-            uow.UpdateSchema(GetType(synoTro.nfbka_db.innerLog).Assembly)
-            uow.CreateObjectTypeRecords()
+        Using dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(DirDB, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
+            Using uow As New DevExpress.Xpo.Session(dl)
+                uow.UpdateSchema(GetType(synoTro.nfbka_db.innerLog).Assembly)
+                uow.CreateObjectTypeRecords()
+            End Using
         End Using
     End Sub
 

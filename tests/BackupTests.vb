@@ -59,6 +59,20 @@ Public Class BackupTests
     End Sub
 
     <Fact>
+    Public Sub TheSameArchiverSavesAgainWithAFreshCopyOfTheDatabase()
+        Sandbox.Install()
+        ShopData.Create(New Byte(4095) {})
+        Dim archiver As New BackupArchiver()
+        For run As Integer = 1 To 2
+            archiver.SaveArchiveAsync().Wait()
+            Using zip As ZipFile = ZipFile.Read(archiver.GetArchivePath())
+                Assert.Contains("NegozioFacile2/" & AppEnvironment.GetDatabaseFileName(), zip.EntryFileNames)
+            End Using
+            Directory.Delete(Path.GetDirectoryName(archiver.GetArchivePath()), True)
+        Next
+    End Sub
+
+    <Fact>
     Public Sub LargeUploadGoesInChunksWithATaskRowCompletedAtTheEnd()
         Sandbox.Install()
         Dim database(2 * 1024 * 1024 - 1) As Byte

@@ -27,6 +27,7 @@ Public Class MoneyMathTests
     <InlineData(MoneyMath.RoundingMode.NearestFiveCents, 1.225, 1.25)>
     <InlineData(MoneyMath.RoundingMode.UpFiveCents, 1.21, 1.25)>
     <InlineData(MoneyMath.RoundingMode.DownFiveCents, 1.27, 1.25)>
+    <InlineData(MoneyMath.RoundingMode.DownFiveCents, 1.2499, 1.2)>
     Public Sub FiveCentRoundingFollowsItsMode(ByVal mode As MoneyMath.RoundingMode, ByVal value As Double, ByVal expected As Double)
         Assert.Equal(CDec(expected), MoneyMath.ApplyRounding(CDec(value), mode))
     End Sub
@@ -174,12 +175,14 @@ Public Class HttpRequestServerTests
 
     <Fact>
     Public Sub EachRequestGetsTheRespondersText()
-        Dim server As New HttpRequestServer({"http://localhost:8123/"}, Function(request) "hello " & request.QueryString("name"))
+        Dim server As New HttpRequestServer({"http://localhost:8123/"}, Function(request) If(request.QueryString("name") = "nobody", Nothing, "hello " & request.QueryString("name")))
         server.StartListening()
         Try
             Using client As New WebClient()
                 Assert.Equal("hello anna", client.DownloadString("http://localhost:8123/?name=anna"))
                 Assert.Equal("hello bob", client.DownloadString("http://localhost:8123/?name=bob"))
+                Dim failure As WebException = Assert.Throws(Of WebException)(Function() client.DownloadString("http://localhost:8123/?name=nobody"))
+                Assert.Equal(HttpStatusCode.InternalServerError, DirectCast(failure.Response, HttpWebResponse).StatusCode)
             End Using
         Finally
             server.StopListening()

@@ -4,20 +4,17 @@ Public Class SignInTests
 
     ''' <summary>
     ''' "Amministrazione" opens the sign-in dialog; Mono can't start a browser for its address, so
-    ''' the error box is ignored and the test requests the address as the browser would.
+    ''' the error box is ignored and the browser's requests are made, off the UI thread, with the
+    ''' authorize address.
     ''' </summary>
-    <Fact>
-    Public Sub SignInRefusesAWrongStateThenStoresTheCodes()
+    Private Shared Sub SignIn(ByVal browse As Action(Of Uri, WebClient))
         Sandbox.Install()
-        Dim pages As New List(Of String)
         Dim signIn As Ui.Answer = Ui.Window(Of DropboxLoginForm)(
             Sub(f)
                 Dim address As Uri = DirectCast(GetType(DropboxLoginForm).GetField("mAuthorizationUri", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), Uri)
-                Dim wrongState As String = address.AbsoluteUri.Substring(0, address.AbsoluteUri.IndexOf("&state=")) & "&state=wrong"
                 Task.Run(Sub()
                              Using client As New WebClient()
-                                 pages.Add(client.DownloadString(wrongState))
-                                 pages.Add(client.DownloadString(address))
+                                 browse(address, client)
                              End Using
                          End Sub)
             End Sub)
@@ -28,13 +25,39 @@ Public Class SignInTests
                    Ui.Box("Ignore"),
                    signIn)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub SignInRefusesAWrongStateAndRecordsAFailedExchangeThenStoresTheCodes()
+        Dim pages As New List(Of String)
+        SignIn(Sub(address, client)
+                   pages.Add(client.DownloadString(address.AbsoluteUri.Substring(0, address.AbsoluteUri.IndexOf("&state=")) & "&state=wrong"))
+                   pages.Add(client.DownloadString(address.AbsoluteUri.Replace("code=", "code=unknown")))
+                   pages.Add(client.DownloadString(address))
+               End Sub)
 
         Assert.Contains("<h1>Devi riautorizzare</h1>", pages(0))
-        Assert.Contains("<h1>Autenticazione complete!</h1>", pages(1))
+        Assert.Contains("<h1>Devi riautorizzare</h1>", pages(1))
+        Assert.Contains("<h1>Autenticazione complete!</h1>", pages(2))
+        Using session As New DevExpress.Xpo.Session()
+            Assert.Contains(New DevExpress.Xpo.XPCollection(Of synoTro.nfbka_db.innerLog)(session, Nothing), Function(entry) entry.descrizione.Contains("invalid_grant"))
+        End Using
         Dim store As New SettingsStore(New DevExpress.Xpo.Session())
         Assert.StartsWith("dbid:", store.getValueSetting(StringResources.GetString(-393303584), String.Empty))
         Assert.Equal(32, store.getValueSetting(StringResources.GetString(-393303600), String.Empty).Length)
         Assert.Equal(Startup.GetPrimaryCode(), store.getValueSetting(StringResources.GetString(-393303584), String.Empty))
+    End Sub
+
+    <Fact>
+    Public Sub ACookieReplyWithTheStateStoresItsToken()
+        Dim page As String = Nothing
+        SignIn(Sub(address, client)
+                   client.Headers.Add(HttpRequestHeader.Cookie, "access_token=cookietoken")
+                   page = client.DownloadString("http://localhost:8000/?" & address.Query.Substring(address.Query.IndexOf("state=")))
+               End Sub)
+
+        Assert.Contains("<h1>Autenticazione complete!</h1>", page)
+        Assert.Equal("cookietoken", New SettingsStore(New DevExpress.Xpo.Session()).getValueSetting(StringResources.GetString(-393303600), String.Empty))
     End Sub
 
     <Fact>

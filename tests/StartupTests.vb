@@ -49,6 +49,19 @@ Public Class StartupTests
     End Sub
 
     <Fact>
+    Public Sub FailedSchemaUpdateIsReported()
+        Sandbox.Reset()
+        StartAndClose(True)
+        File.WriteAllText(DatabasePaths.DatabaseFilePath(), "not a database")
+        SettingsProvider.GetSettings().setValue(StringResources.GetString(-393303734), "0.1", StringResources.GetString(-393309971))
+        Dim captions As New List(Of String)
+
+        Ui.Run(AddressOf Startup.Main, Ui.Box("OK", captions), Ui.Box("OK", captions))
+
+        Assert.EndsWith(" - CheckAggiornadb", captions(0))
+    End Sub
+
+    <Fact>
     Public Sub MissingDatabaseIsRebuiltAfterTheWarning()
         Sandbox.Reset()
         StartAndClose(True)
