@@ -39,8 +39,11 @@ Public NotInheritable Class BackupArchiver
         End If
 
         Try
+            ' Only a copy that was made is added. The second argument becomes the folder inside the
+            ' archive.
             If System.IO.File.Exists(AppEnvironment.GetDatabaseFilePath()) Then
                 System.IO.File.Copy(AppEnvironment.GetDatabaseFilePath(), Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName()))
+                filesToBackup.Add(New File_Commessa(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName()), "NegozioFacile2"))
             End If
         Catch ex As Exception
             Dim errHandler As New clsErrorHandler("CreaFilesBCK.creaDBFolder", ex, StringResources.GetString(-393309769))
@@ -51,10 +54,6 @@ Public NotInheritable Class BackupArchiver
             Exit Sub
 
         End Try
-
-        ' The second argument becomes the folder inside the archive. Without a database there is no
-        ' copy to add.
-        If File.Exists(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName())) Then filesToBackup.Add(New File_Commessa(Path.Combine(workingDirectory, AppEnvironment.GetDatabaseFileName()), "NegozioFacile2"))
     End Sub
 
     Private Sub processLogs()
