@@ -26,7 +26,7 @@ Friend NotInheritable Class AppEnvironment
     End Function
 
     Friend Shared Function ReadSettingValue() As String
-        Return SettingsProvider.zk().getValue(StringResources.GetString(-393309956), String.Empty, StringResources.GetString(-393309971))
+        Return SettingsProvider.GetCompanySettings().getValue(StringResources.GetString(-393309956), String.Empty, StringResources.GetString(-393309971))
     End Function
 
     Public Shared Function GetReleaseChannel() As String
@@ -103,7 +103,7 @@ Friend NotInheritable Class AppEnvironment
     End Function
 
     Friend Shared Function GetCustomDataFolder() As String
-        Return LegacySettingsStore.sr().getValue(StringResources.GetString(-393309266), String.Empty, StringResources.GetString(-393309971))
+        Return LegacySettingsStore.GetSettings().getValue(StringResources.GetString(-393309266), String.Empty, StringResources.GetString(-393309971))
     End Function
 
     ''' <summary>
@@ -230,7 +230,7 @@ Friend NotInheritable Class AppEnvironment
     End Function
 
     Friend Shared Function GetStoredDataFolder() As String
-        Dim settings = SettingsProvider.zk()
+        Dim settings = SettingsProvider.GetCompanySettings()
         Dim folder As String = StringResources.GetString(-393309501)
         ' The string set just above is the default when nothing is stored. SetStoredDataFolder
         ' writes the same key and section, so its value is what this returns next.
@@ -239,7 +239,7 @@ Friend NotInheritable Class AppEnvironment
     End Function
 
     Friend Shared Sub SetStoredDataFolder(folder As String)
-        SettingsProvider.zk().setValue(StringResources.GetString(-393309510), folder, StringResources.GetString(-393309476))
+        SettingsProvider.GetCompanySettings().setValue(StringResources.GetString(-393309510), folder, StringResources.GetString(-393309476))
     End Sub
 
     Friend Shared Function GetStoredDataFilePath() As String
@@ -255,17 +255,17 @@ Friend NotInheritable Class AppEnvironment
             ' Right(x, Len(x) - 5) drops the first five characters. A 12-character value keeps its
             ' last 7. A value shorter than five characters gives a negative length, which Right
             ' rejects with an exception.
-            Return Right(SettingsProvider.zj(), Len(SettingsProvider.zj()) - 5) & StringResources.GetString(-393309580)
+            Return Right(SettingsProvider.GetVersionText(), Len(SettingsProvider.GetVersionText()) - 5) & StringResources.GetString(-393309580)
         Else
-            Return String.Format(StringResources.GetString(-393309574), Right(SettingsProvider.zj(), Len(SettingsProvider.zj()) - 5), caption)
+            Return String.Format(StringResources.GetString(-393309574), Right(SettingsProvider.GetVersionText(), Len(SettingsProvider.GetVersionText()) - 5), caption)
         End If
     End Function
 
     Public Shared Function BuildAboutText(caption As String) As String
         If String.IsNullOrWhiteSpace(caption) Then
-            Return Right(SettingsProvider.zj(), Len(SettingsProvider.zj()) - 5) & StringResources.GetString(-393309609)
+            Return Right(SettingsProvider.GetVersionText(), Len(SettingsProvider.GetVersionText()) - 5) & StringResources.GetString(-393309609)
         Else
-            Return String.Format(StringResources.GetString(-393309631), Right(SettingsProvider.zj(), Len(SettingsProvider.zj()) - 5), caption)
+            Return String.Format(StringResources.GetString(-393309631), Right(SettingsProvider.GetVersionText(), Len(SettingsProvider.GetVersionText()) - 5), caption)
         End If
     End Function
 

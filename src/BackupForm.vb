@@ -505,11 +505,11 @@ Public NotInheritable Class BackupForm
     Private Sub LoadSchedule()
         If AppState.su() = AppState.ConnectionState.Connected Then
             Dim settings As New SettingsStore(Me.Session.DataLayer)
-            Dim startTime As TimeSpan = settings.sm(StringResources.GetString(-393295818), Nothing)
+            Dim startTime As TimeSpan = settings.getValueSettingTime(StringResources.GetString(-393295818), Nothing)
             Me.StartTimeEdit.EditValue = startTime
             ' A zero time means none is set, so nothing is scheduled.
             If startTime.Ticks > 0 Then Me.ScheduleStartBackup(startTime)
-            Dim endTime As TimeSpan = settings.sm(StringResources.GetString(-393295813), Nothing)
+            Dim endTime As TimeSpan = settings.getValueSettingTime(StringResources.GetString(-393295813), Nothing)
             Me.EndTimeEdit.EditValue = endTime
             If endTime.Ticks > 0 Then Me.ScheduleEndBackup(endTime)
         End If
@@ -528,7 +528,7 @@ Public NotInheritable Class BackupForm
         If editor IsNot Nothing Then
             Dim time As TimeSpan = CDate(editor.EditValue).TimeOfDay
             Dim settings As New SettingsStore(Me.Session.DataLayer)
-            settings.sn(StringResources.GetString(-393295832) & key, time)
+            settings.updateValueSettingTime(StringResources.GetString(-393295832) & key, time)
             If key = StringResources.GetString(-393295844) Then
                 ScheduleStartBackup(time)
                 Return

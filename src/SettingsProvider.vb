@@ -10,14 +10,14 @@ Friend NotInheritable Class SettingsProvider
         Return New DNSettings(IO.Path.Combine(DatabasePaths.ApplicationFolder(), "settings.ini"))
     End Function
 
-    Friend Shared Function zk() As DNSettings
+    Friend Shared Function GetCompanySettings() As DNSettings
         Return New DNSettings(IO.Path.Combine(AppEnvironment.GetCompanyDataFolder(), "settings.ini"))
     End Function
 
     ''' <summary>
     ''' The version text; its first five characters are the prefix that BuildWindowTitle drops.
     ''' </summary>
-    Friend Shared Function zj() As String
+    Friend Shared Function GetVersionText() As String
         Return "Ver. " & Application.ProductVersion
     End Function
 
@@ -28,7 +28,7 @@ End Class
 ''' </summary>
 Friend NotInheritable Class LegacySettingsStore
 
-    Friend Shared Function sr() As DNSettings
+    Friend Shared Function GetSettings() As DNSettings
         Return New DNSettings(IO.Path.Combine(AppEnvironment.GetApplicationDataFolder(), "settings.ini"))
     End Function
 

@@ -31,13 +31,13 @@ Friend NotInheritable Class SettingsStore
     ''' <summary>
     ''' A time of day, stored as text; a missing or unreadable one gives the default.
     ''' </summary>
-    Friend Function sm(ByVal key As String, ByVal defaultValue As TimeSpan) As TimeSpan
+    Friend Function getValueSettingTime(ByVal key As String, ByVal defaultValue As TimeSpan) As TimeSpan
         Dim value As TimeSpan
         If TimeSpan.TryParse(getValueSetting(key, String.Empty), Globalization.CultureInfo.InvariantCulture, value) Then Return value
         Return defaultValue
     End Function
 
-    Friend Sub sn(ByVal key As String, ByVal value As TimeSpan)
+    Friend Sub updateValueSettingTime(ByVal key As String, ByVal value As TimeSpan)
         updateValueSettingGen(key, value.ToString("c"))
     End Sub
 

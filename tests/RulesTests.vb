@@ -83,13 +83,13 @@ Public Class AppEnvironmentTests
         Assert.Equal(AppEnvironment.GetPersonalDataFolder(), AppEnvironment.GetDataFolder())
         Dim custom As String = "/tmp/synoTro-tests/custom"
         For Each value As String In {"   ", custom}
-            LegacySettingsStore.sr().setValue(StringResources.GetString(-393309266), value, StringResources.GetString(-393309971))
+            LegacySettingsStore.GetSettings().setValue(StringResources.GetString(-393309266), value, StringResources.GetString(-393309971))
         Next
         Assert.Equal(custom, AppEnvironment.GetDataFolder())
         Assert.Equal(Path.Combine(custom, StringResources.GetString(-393311566)), AppEnvironment.GetDataRootPath())
         Assert.StartsWith(custom, AppEnvironment.GetDataSubfolderPath())
         Assert.StartsWith(AppEnvironment.GetPersonalDataFolder(), AppEnvironment.GetBackupFolder())
-        LegacySettingsStore.sr().setValue(StringResources.GetString(-393309266), "   ", StringResources.GetString(-393309971))
+        LegacySettingsStore.GetSettings().setValue(StringResources.GetString(-393309266), "   ", StringResources.GetString(-393309971))
         Assert.Equal(Path.Combine(AppEnvironment.GetPersonalDataFolder(), StringResources.GetString(-393311566)), AppEnvironment.GetDataRootPath())
     End Sub
 
