@@ -90,7 +90,7 @@ Public NotInheritable Class DropboxLoginForm
                     ' Blocks until the code has been exchanged for tokens. The redirect URI here
                     ' must be the same one used to build the authorization address, because the
                     ' exchange is checked against it.
-                    Dim response As OAuth2Response = DropboxOAuth2Helper.ProcessCodeFlowAsync(callbackCode, DropboxLoginForm2.admin_link(), Startup.GetProductName(), mRedirectURI, Nothing, Nothing).Result
+                    Dim response As OAuth2Response = DropboxOAuth2Helper.ProcessCodeFlowAsync(callbackCode, DropboxLoginForm2.GetAppKey(), Startup.GetProductName(), mRedirectURI, Nothing, Nothing).Result
 
                     mAccessToken = response.AccessToken
                     mRefreshToken = response.RefreshToken

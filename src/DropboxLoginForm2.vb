@@ -19,13 +19,13 @@ Public NotInheritable Class DropboxLoginForm2
     Private Sub btnAdmin_Click(sender As Object, e As EventArgs) Handles btnAdmin.Click
         Me.Hide()
 
-        Const uid As String = "YOUR_DROPBOX_APP_KEY"
-        Const apk As String = "http://localhost:8000/"
+        Const appKey As String = "YOUR_DROPBOX_APP_KEY"
+        Const redirectUri As String = "http://localhost:8000/"
         '
         Dim Nonce As String = Guid.NewGuid().ToString("N")
-        Dim authorizeUri As Uri = DropboxOAuth2Helper.GetAuthorizeUri(OAuthResponseType.Code, uid, apk, Nonce, tokenAccessType:=TokenAccessType.Online)
+        Dim authorizeUri As Uri = DropboxOAuth2Helper.GetAuthorizeUri(OAuthResponseType.Code, appKey, redirectUri, Nonce, tokenAccessType:=TokenAccessType.Online)
 
-        Using Autentica As New DropboxLoginForm(authorizeUri, Nonce, apk)
+        Using Autentica As New DropboxLoginForm(authorizeUri, Nonce, redirectUri)
 
             ' Fields change only on OK, so a cancelled sign-in keeps earlier values.
             If Autentica.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -67,11 +67,11 @@ Public NotInheritable Class DropboxLoginForm2
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
     End Sub
 
-    Friend Shared Function admin_link() As String
+    Friend Shared Function GetAppKey() As String
         ' Keep equal to the key in btnAdmin_Click.
-        Const uid As String = "YOUR_DROPBOX_APP_KEY"
+        Const appKey As String = "YOUR_DROPBOX_APP_KEY"
 
-        Return uid
+        Return appKey
     End Function
 
 End Class
