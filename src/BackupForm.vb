@@ -21,8 +21,8 @@ Public NotInheritable Class BackupForm
     Private endTimer As System.Threading.Timer = Nothing
 
     Private Sub BackupForm_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
-        ' Without a primary code, manual sync is disabled.
-        If String.IsNullOrWhiteSpace(Startup.GetPrimaryCode()) Then
+        ' Without a user id, manual sync is disabled.
+        If String.IsNullOrWhiteSpace(Startup.GetUserId()) Then
             Me.SyncButton.Enabled = False
         End If
         Dim state As AppState.ConnectionState
@@ -85,7 +85,7 @@ Public NotInheritable Class BackupForm
         If pendingTasks.Count > 0 Then
             For Each pendingTask As synoTro.nfbka_db.ongoingTasks In pendingTasks
                 If File.Exists(pendingTask.localFile) Then
-                    Using client As New Dropbox.Api.DropboxClient(Startup.GetSecondaryCode(), DropboxLoginForm2.GetAppKey(), Startup.GetProductName())
+                    Using client As New Dropbox.Api.DropboxClient(Startup.GetAccessToken(), DropboxLoginForm2.GetAppKey(), Startup.GetProductName())
                         Using source = File.Open(pendingTask.localFile, FileMode.Open, FileAccess.Read)
                             Await UploadChunkedAsync(pendingTask.remoteFile, source, client, pendingTask.gid, pendingTask.chunkSize)
                         End Using
@@ -170,7 +170,7 @@ Public NotInheritable Class BackupForm
                     Me.ProgressBar.EditValue = 0
                 Catch ex As Exception
                 End Try
-                Using client As New Dropbox.Api.DropboxClient(Startup.GetSecondaryCode(), DropboxLoginForm2.GetAppKey(), Startup.GetProductName())
+                Using client As New Dropbox.Api.DropboxClient(Startup.GetAccessToken(), DropboxLoginForm2.GetAppKey(), Startup.GetProductName())
                     ' Files up to 512000 bytes go up in one call with no task row, so they cannot
                     ' be resumed.
                     If source.Length <= 512000 Then

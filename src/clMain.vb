@@ -9,14 +9,14 @@ Imports System.Threading
 ''' </summary>
 Friend NotInheritable Class Startup
 
-    Shared _ismini As Boolean
-    Shared _cuser As String
+    Shared _configValid As Boolean
+    Shared _userId As String
     Private _caption As String
-    Shared _valgCloseAlLMode As Boolean
+    Shared _started As Boolean
     Shared _extraText As String
     Private _icon As Icon
     Private Shared _oMain As BackupForm
-    Shared _dbversSrv As String
+    Shared _accessToken As String
 
     <STAThread>
     Public Shared Sub Main()
@@ -95,7 +95,7 @@ Friend NotInheritable Class Startup
         ' The warning appears only when a path setting exists; with no setting nothing is shown.
         If (Not IO.Directory.Exists(AppEnvironment.GetDataRootPath()) AndAlso (String.IsNullOrWhiteSpace(AppEnvironment.ReadSettingValue()) = False)) Then
             XtraMessageBox.Show("il path configurato per la cartella dati risulta inacessibile. E' possibile ricofigurarlo da 'Impostazioni' nella schermata inziale. NB: Prova ad inserirlo a mano nel path prima di uscire dal programma!", "Attenzione", MessageBoxButtons.OK, MessageBoxIcon.Error)
-            _ismini = False
+            _configValid = False
 
         End If
 
@@ -125,11 +125,11 @@ Friend NotInheritable Class Startup
 
             Dim oSettings As New SettingsStore(uow)                       'creo una istanza
 
-            _cuser = oSettings.getValueSetting(StringResources.GetString(-393303584), String.Empty)
-            _dbversSrv = oSettings.getValueSetting(StringResources.GetString(-393303600), String.Empty)
+            _userId = oSettings.getValueSetting(StringResources.GetString(-393303584), String.Empty)
+            _accessToken = oSettings.getValueSetting(StringResources.GetString(-393303600), String.Empty)
 
             ' An empty stored code is treated as a first start.
-            If (String.IsNullOrWhiteSpace(_cuser)) Then
+            If (String.IsNullOrWhiteSpace(_userId)) Then
                 ' e' il primo avvio: devo mostrare la schermata di configurazione
                 RunSetupDialog(oSettings)
 
@@ -161,19 +161,19 @@ Friend NotInheritable Class Startup
 
             If result = DialogResult.OK Then
 
-                _cuser = form.getUserId()
+                _userId = form.getUserId()
 
-                If (Not String.IsNullOrWhiteSpace(_cuser)) Then
+                If (Not String.IsNullOrWhiteSpace(_userId)) Then
 
-                    oSettings.updateValueSettingGen(StringResources.GetString(-393303584), _cuser)
+                    oSettings.updateValueSettingGen(StringResources.GetString(-393303584), _userId)
 
                 End If
 
-                _dbversSrv = form.getAccessToken()
+                _accessToken = form.getAccessToken()
 
-                If (Not String.IsNullOrWhiteSpace(_dbversSrv)) Then
+                If (Not String.IsNullOrWhiteSpace(_accessToken)) Then
 
-                    oSettings.updateValueSettingGen(StringResources.GetString(-393303600), _dbversSrv)
+                    oSettings.updateValueSettingGen(StringResources.GetString(-393303600), _accessToken)
 
                 End If
             Else
@@ -183,10 +183,9 @@ Friend NotInheritable Class Startup
     End Sub
 
     ''' <summary>
-    ''' This returns False only when creating the database fails. dirdb is a connection string and
-    ''' is not modified.
+    ''' This returns False only when creating the database fails. connectionString is not modified.
     ''' </summary>
-    Private Shared Function CheckAggiornadb(ByRef dirdb As String) As Boolean
+    Private Shared Function CheckAggiornadb(ByRef connectionString As String) As Boolean
         Dim oSettings As DNSettings = SettingsProvider.GetSettings()
 
         ' An empty id marks a first install. The id and version are written only after
@@ -194,7 +193,7 @@ Friend NotInheritable Class Startup
         ' again.
         If (oSettings.getValue(StringResources.GetString(-393309956), String.Empty, StringResources.GetString(-393309971)) = String.Empty) Then
             Try
-                RecreateDatabase(dirdb)
+                RecreateDatabase(connectionString)
                 oSettings.setValue(StringResources.GetString(-393309956), Guid.NewGuid().ToString(), StringResources.GetString(-393309971))
                 oSettings.setValue(StringResources.GetString(-393303734), Application.ProductVersion, StringResources.GetString(-393309971))
             Catch ex As Exception
@@ -208,7 +207,7 @@ Friend NotInheritable Class Startup
             If (Not IO.File.Exists(DatabasePaths.DatabaseFilePath())) Then
                 XtraMessageBox.Show(StringResources.GetString(-393303849), StringResources.GetString(-393303909), MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 Try
-                    RecreateDatabase(dirdb)
+                    RecreateDatabase(connectionString)
                     Return True
                 Catch ex As Exception
                     Dim oError As New clsErrorHandler(StringResources.GetString(-393303752), ex, StringResources.GetString(-393303787))
@@ -224,7 +223,7 @@ Friend NotInheritable Class Startup
                 Try
                     ' This temporary layer may add missing tables and columns, unlike the default
                     ' layer set later.
-                    Using dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(dirdb, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
+                    Using dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(connectionString, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
                         Using uow As New DevExpress.Xpo.Session(dl)
                             uow.UpdateSchema(GetType(synoTro.nfbka_db.innerLog).Assembly)
                             uow.CreateObjectTypeRecords()
@@ -250,7 +249,7 @@ Friend NotInheritable Class Startup
         Return True
     End Function
 
-    Friend Shared Sub RecreateDatabase(ByVal DirDB As String)
+    Friend Shared Sub RecreateDatabase(ByVal connectionString As String)
 
         'verifico la presenza della directory app data e in caso la creo.
         If (Not IO.Directory.Exists(DatabasePaths.ApplicationFolder())) Then
@@ -266,7 +265,7 @@ Friend NotInheritable Class Startup
             My.Computer.FileSystem.DeleteFile(DatabasePaths.DatabaseFilePath(), Microsoft.VisualBasic.FileIO.UIOption.OnlyErrorDialogs, Microsoft.VisualBasic.FileIO.RecycleOption.SendToRecycleBin)
         End If
 
-        Using dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(DirDB, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
+        Using dl As DevExpress.Xpo.IDataLayer = DevExpress.Xpo.XpoDefault.GetDataLayer(connectionString, DevExpress.Xpo.DB.AutoCreateOption.DatabaseAndSchema)
             Using uow As New DevExpress.Xpo.Session(dl)
                 uow.UpdateSchema(GetType(synoTro.nfbka_db.innerLog).Assembly)
                 uow.CreateObjectTypeRecords()
@@ -326,25 +325,25 @@ Friend NotInheritable Class Startup
         Return DevExpress.Utils.ResourceImageHelperCore.CreateIconFromResourcesEx("synoTro.Resources.Logo.ico", GetType(BackupForm).Assembly)
     End Function
 
-    Public Shared Function GetPrimaryCode() As String
-        Return _cuser
+    Public Shared Function GetUserId() As String
+        Return _userId
     End Function
-    Public Shared Sub SetPrimaryCode(ByVal value As String)
-        _cuser = value
+    Public Shared Sub SetUserId(ByVal value As String)
+        _userId = value
     End Sub
 
-    Public Shared Function GetSecondaryCode() As String
-        Return _dbversSrv
+    Public Shared Function GetAccessToken() As String
+        Return _accessToken
     End Function
-    Public Shared Sub SetSecondaryCode(ByVal value As String)
-        _dbversSrv = value
+    Public Shared Sub SetAccessToken(ByVal value As String)
+        _accessToken = value
     End Sub
 
     Public Shared Function GetConfigValid() As Boolean
-        Return _ismini
+        Return _configValid
     End Function
     Public Shared Sub SetConfigValid(ByVal value As Boolean)
-        _ismini = value
+        _configValid = value
     End Sub
 
     Public Shared Function GetExtraText() As String
@@ -355,10 +354,10 @@ Friend NotInheritable Class Startup
     End Sub
 
     Public Shared Function GetStarted() As Boolean
-        Return _valgCloseAlLMode
+        Return _started
     End Function
     Public Shared Sub SetStarted(ByVal value As Boolean)
-        _valgCloseAlLMode = value
+        _started = value
     End Sub
 
     Friend Shared Function GetProductName() As String

@@ -11,10 +11,10 @@ Public Class MainWindowTests
     End Sub
 
     ''' <summary>
-    ''' The main window as the program runs it once a primary code is stored.
+    ''' The main window as the program runs it once a user id is stored.
     ''' </summary>
     Friend Shared Sub ShowMainWindow(ParamArray answers As Ui.Answer())
-        Startup.SetPrimaryCode("dbid:account")
+        Startup.SetUserId("dbid:account")
         Ui.Run(Sub() Application.Run(New BackupForm()), answers)
     End Sub
 

@@ -45,7 +45,7 @@ Public Class SignInTests
         Dim store As New SettingsStore(New DevExpress.Xpo.Session())
         Assert.StartsWith("dbid:", store.getValueSetting(StringResources.GetString(-393303584), String.Empty))
         Assert.Equal(32, store.getValueSetting(StringResources.GetString(-393303600), String.Empty).Length)
-        Assert.Equal(Startup.GetPrimaryCode(), store.getValueSetting(StringResources.GetString(-393303584), String.Empty))
+        Assert.Equal(Startup.GetUserId(), store.getValueSetting(StringResources.GetString(-393303584), String.Empty))
     End Sub
 
     <Fact>

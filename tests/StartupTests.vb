@@ -4,7 +4,7 @@ Imports System.Xml.Linq
 Public Class StartupTests
 
     ''' <summary>
-    ''' A start as the program runs it: the first-start dialog (when no primary code is stored) and
+    ''' A start as the program runs it: the first-start dialog (when no user id is stored) and
     ''' the licence's login dialog, each declined, then the main window, closed.
     ''' </summary>
     Private Shared Sub StartAndClose(ByVal firstStart As Boolean, ParamArray before As Ui.Answer())
@@ -85,8 +85,8 @@ Public Class StartupTests
 
         StartAndClose(False)
 
-        Assert.Equal("dbid:account", Startup.GetPrimaryCode())
-        Assert.Equal("token", Startup.GetSecondaryCode())
+        Assert.Equal("dbid:account", Startup.GetUserId())
+        Assert.Equal("token", Startup.GetAccessToken())
     End Sub
 
 End Class
