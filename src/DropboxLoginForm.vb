@@ -40,7 +40,7 @@ Public NotInheritable Class DropboxLoginForm
     Private mAccountId As String
     Private mVerificationLog As String = String.Empty
     Private mNavigationLog As String = String.Empty
-    Private mIsaccessTokenReceived As Boolean = True
+    Private mIsAccessTokenMissing As Boolean = True
     Private mRefreshToken As String = String.Empty
     ''' <summary>
     ''' The constructor always overwrites this default with the redirect address it receives.
@@ -96,7 +96,7 @@ Public NotInheritable Class DropboxLoginForm
                     mRefreshToken = response.RefreshToken
                     mAccountId = response.Uid
                     mExpiresAt = response.ExpiresAt
-                    mIsaccessTokenReceived = False
+                    mIsAccessTokenMissing = False
                     ' Setting DialogResult is what closes the modal dialog and lets the caller
                     ' read the tokens.
                     Me.DialogResult = System.Windows.Forms.DialogResult.OK
@@ -160,7 +160,7 @@ Public NotInheritable Class DropboxLoginForm
 
                         Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
-                        ProcessHTTPRequest = GetFailedSuccessHtml()
+                        ProcessHTTPRequest = GetFailedHtml()
 
                     Else
 
@@ -177,7 +177,7 @@ Public NotInheritable Class DropboxLoginForm
                     mRefreshToken = tokenResult.RefreshToken
                     mAccountId = tokenResult.Uid
                     mExpiresAt = tokenResult.ExpiresAt
-                    mIsaccessTokenReceived = False
+                    mIsAccessTokenMissing = False
                     Me.DialogResult = Windows.Forms.DialogResult.OK
 
                     ProcessHTTPRequest = GetSuccessHtml()
@@ -190,7 +190,7 @@ Public NotInheritable Class DropboxLoginForm
 
     End Function
 
-    Private Function GetFailedSuccessHtml() As String
+    Private Function GetFailedHtml() As String
 
         ' HTMLResponse leaves the body and the dialog div open, and HTMLMessages closes them, so
         ' HTMLMessages must always be appended last.
@@ -242,7 +242,7 @@ Public NotInheritable Class DropboxLoginForm
     Private Sub DropboxLoginForm_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
 #Enable Warning IDE1006 ' Convenzioni di denominazione
 
-        If mIsaccessTokenReceived Then
+        If mIsAccessTokenMissing Then
 
             Dim errorHandler As New synoTro.clsErrorHandler(tabMessageConst, Nothing) With {
                             .Log = String.Format(NoAccessTokenErrorMessageConst, vbCrLf, mVerificationLog, mNavigationLog)
@@ -263,7 +263,7 @@ Public NotInheritable Class DropboxLoginForm
 
     End Sub
 
-    Private Sub DropboxLoginForm_DocumentCompleted(sender As Object, e As WebBrowserNavigatingEventArgs)
+    Private Sub WebBrowser_Navigating(sender As Object, e As WebBrowserNavigatingEventArgs)
 
         mVerificationLog &= e.Url.ToString & vbCrLf
 
@@ -303,7 +303,7 @@ Public NotInheritable Class DropboxLoginForm
             mAccountId = tokenResult.Uid
 
             e.Cancel = True
-            mIsaccessTokenReceived = False
+            mIsAccessTokenMissing = False
             Me.DialogResult = Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
@@ -364,7 +364,7 @@ Public NotInheritable Class DropboxLoginForm
     Public Function GetExpiresAt() As Date?
         Return mExpiresAt
     End Function
-    Private Sub WebBrowser1_DocumentCompleted1(sender As Object, e As WebBrowserNavigatedEventArgs)
+    Private Sub WebBrowser_Navigated(sender As Object, e As WebBrowserNavigatedEventArgs)
 
         mNavigationLog &= e.Url.ToString & vbCrLf
 
@@ -400,7 +400,7 @@ Public NotInheritable Class DropboxLoginForm
             mAccessToken = tokenResult.AccessToken
             mAccountId = tokenResult.Uid
 
-            mIsaccessTokenReceived = False
+            mIsAccessTokenMissing = False
             Me.DialogResult = Windows.Forms.DialogResult.OK
 
         Catch ex As Exception
