@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' BackupComplete is set True only when the database copy fails. It then stops the log step and the
+''' BackupFailed is set True only when the database copy fails. It then stops the log step and the
 ''' archive save.
 ''' </summary>
 Public NotInheritable Class BackupArchiver
@@ -9,7 +9,7 @@ Public NotInheritable Class BackupArchiver
     Private filesToBackup As List(Of File_Commessa)
     Private archivePath As String
     Private workingDirectory As String = String.Empty
-    Private BackupComplete As Boolean
+    Private BackupFailed As Boolean
 
     Friend Event ProgressChanged As ProgressChangedHandler
 
@@ -20,11 +20,11 @@ Public NotInheritable Class BackupArchiver
     End Sub
 
     ''' <summary>
-    ''' The database step must run first, because it sets workingDirectory and BackupComplete, which
+    ''' The database step must run first, because it sets workingDirectory and BackupFailed, which
     ''' the later steps rely on.
     ''' </summary>
-    Private Sub private_CreaFilesBCK()
-        BackupComplete = False
+    Private Sub CreaFilesBCK()
+        BackupFailed = False
         filesToBackup = New List(Of File_Commessa)
         processCurrentDB()
         processLogs()
@@ -49,8 +49,8 @@ Public NotInheritable Class BackupArchiver
             Dim errHandler As New clsErrorHandler("CreaFilesBCK.creaDBFolder", ex, StringResources.GetString(-393309769))
             errHandler.handleError(True)
             ' No archive is written after this, because SaveArchiveAsync returns when
-            ' BackupComplete is True.
-            BackupComplete = True
+            ' BackupFailed is True.
+            BackupFailed = True
             Exit Sub
 
         End Try
@@ -58,13 +58,13 @@ Public NotInheritable Class BackupArchiver
 
     Private Sub processLogs()
         Dim logDirs As String()
-        Dim ULeaf As IO.DirectoryInfo
+        Dim logDir As IO.DirectoryInfo
         Dim targetFile As IO.FileInfo
         Dim files As IO.FileInfo()
-        Dim DT As Integer
+        Dim fileIdx As Integer
         Dim dirIdx As Integer
 
-        If BackupComplete Then Exit Sub
+        If BackupFailed Then Exit Sub
         If Not Directory.Exists(AppEnvironment.GetDataSubfolderPath()) Then Exit Sub
         ' Only direct subfolders are scanned. The L*.LOG files of each go under an archive folder
         ' named LOG_ plus the subfolder name.
@@ -72,11 +72,11 @@ Public NotInheritable Class BackupArchiver
 
 
         For dirIdx = 0 To logDirs.Length - 1
-            ULeaf = New IO.DirectoryInfo(logDirs(dirIdx))
-            files = ULeaf.GetFiles("L*.LOG")
-            For DT = 0 To files.Length - 1
-                targetFile = files(DT)
-                filesToBackup.Add(New File_Commessa(targetFile.FullName, "LOG_" & ULeaf.Name))
+            logDir = New IO.DirectoryInfo(logDirs(dirIdx))
+            files = logDir.GetFiles("L*.LOG")
+            For fileIdx = 0 To files.Length - 1
+                targetFile = files(fileIdx)
+                filesToBackup.Add(New File_Commessa(targetFile.FullName, "LOG_" & logDir.Name))
             Next
         Next
     End Sub
@@ -105,9 +105,9 @@ Public NotInheritable Class BackupArchiver
     Friend Async Function SaveArchiveAsync() As Task
         ' The file list is built when it is missing or empty. A save empties it, so each call
         ' builds it anew.
-        If filesToBackup Is Nothing Then private_CreaFilesBCK()
-        If filesToBackup.Count = 0 Then private_CreaFilesBCK()
-        If BackupComplete Then Return
+        If filesToBackup Is Nothing Then CreaFilesBCK()
+        If filesToBackup.Count = 0 Then CreaFilesBCK()
+        If BackupFailed Then Return
 
         archivePath = CreateTempArchivePath()
         If Not Directory.Exists(Path.GetDirectoryName(archivePath)) Then
