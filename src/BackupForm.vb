@@ -483,7 +483,7 @@ Public NotInheritable Class BackupForm
         If Me.WindowState = FormWindowState.Minimized Then
             ' While minimised, the form appears only as the tray icon.
             Me.ShowInTaskbar = False
-            Me.ShowBalloonTip2(StringResources.GetString(-393295774), StringResources.GetString(-393311536), ToolTipIcon.Info)
+            Me.ShowBalloonTip(StringResources.GetString(-393295774), StringResources.GetString(-393311536), ToolTipIcon.Info)
         Else
             Me.ShowInTaskbar = True
         End If
@@ -493,7 +493,7 @@ Public NotInheritable Class BackupForm
         Me.WindowState = FormWindowState.Normal
     End Sub
 
-    Friend Sub ShowBalloonTip2(ByVal tipText As String, ByVal tipTitle As String, ByVal tipIcon As ToolTipIcon)
+    Friend Sub ShowBalloonTip(ByVal tipText As String, ByVal tipTitle As String, ByVal tipIcon As ToolTipIcon)
         Me.TrayIcon.BalloonTipText = tipText
         Me.TrayIcon.BalloonTipTitle = tipTitle
         Me.TrayIcon.BalloonTipIcon = tipIcon

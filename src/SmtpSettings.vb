@@ -173,13 +173,13 @@ Partial Friend NotInheritable Class SmtpSettings
     End Function
 
     Friend Shared Sub SetSmtpUsername(ByVal value As String)
-        Dim oClSql As DNSettings = SettingsProvider.GetSettings()
+        Dim oSettings As DNSettings = SettingsProvider.GetSettings()
 
         ' A whitespace-only name is saved as empty, so CreateMailer then skips credentials.
         If (String.IsNullOrWhiteSpace(value)) Then
             value = String.Empty
         End If
-        oClSql.setValue(StringResources.GetString(-393302951), value, StringResources.GetString(-393302863))
+        oSettings.setValue(StringResources.GetString(-393302951), value, StringResources.GetString(-393302863))
     End Sub
     Friend Shared Function GetSmtpPassword() As String
 
@@ -189,13 +189,13 @@ Partial Friend NotInheritable Class SmtpSettings
 
     Friend Shared Sub SetSmtpPassword(ByVal value As String)
 
-        Dim oClSql As DNSettings = SettingsProvider.GetSettings()
+        Dim oSettings As DNSettings = SettingsProvider.GetSettings()
 
         ' A whitespace-only password is saved as empty.
         If (String.IsNullOrWhiteSpace(value)) Then
             value = String.Empty
         End If
-        oClSql.setValue(StringResources.GetString(-393302964), value, StringResources.GetString(-393302863))
+        oSettings.setValue(StringResources.GetString(-393302964), value, StringResources.GetString(-393302863))
 
     End Sub
 
