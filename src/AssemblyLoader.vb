@@ -28,7 +28,7 @@ Public NotInheritable Class AssemblyLoader
         Dim buffer As Byte() = Nothing
         Using stream As Stream = executing.GetManifestResourceStream(resourceName)
             If stream Is Nothing Then
-                Throw New Exception(resourceName & Convert.ToString(StringResources.GetString(-393310725)))
+                Throw New Exception(resourceName & StringResources.GetString(-393310725))
             End If
             ' The length is cast to Integer, so a resource must fit in a single array.
             buffer = New Byte(CInt(stream.Length) - 1) {}

@@ -131,7 +131,7 @@ Public NotInheritable Class EditorUtilities
     ''' </summary>
     Friend Shared Sub OpenPath(ByVal folderName As String, ByVal useFileEx As Boolean)
         Try
-            If useFileEx = True Then
+            If useFileEx Then
                 Call Shell("explorer.exe " & folderName, AppWinStyle.NormalFocus)
             Else
                 Process.Start("explorer.exe", "/select, " & IO.Path.GetDirectoryName(folderName))
@@ -176,10 +176,10 @@ Public NotInheritable Class EditorUtilities
     ''' Only Nothing and DBNull count; an empty string returns False.
     ''' </summary>
     Friend Shared Function IsNullOrDbNull(ByVal o As Object) As Boolean
-        If o Is Nothing = True Then
+        If o Is Nothing Then
             Return True
         End If
-        If IsDBNull(o) = True Then
+        If IsDBNull(o) Then
             Return True
         End If
         Return False
@@ -191,7 +191,7 @@ Public NotInheritable Class EditorUtilities
 
         activeEdit = TryCast(sender, DevExpress.XtraEditors.PopupBaseEdit)
 
-        If activeEdit Is Nothing = False Then
+        If activeEdit IsNot Nothing Then
 
             Try
                 ' The width follows the editor less 4 pixels and the popup keeps its height.

@@ -49,11 +49,11 @@ Public NotInheritable Class HttpRequestServer
         ' The outer work item blocks in GetContext. Each context gets its own work item, so a slow
         ' responder does not hold up accepting the next request.
         ThreadPool.QueueUserWorkItem(
-            Function(o)
+            Sub(o)
                 Try
                     While _listener.IsListening
                         ThreadPool.QueueUserWorkItem(
-                            Function(c)
+                            Sub(c)
                                 Dim ctx = TryCast(c, HttpListenerContext)
                                 Interlocked.Increment(_inFlight)
                                 Try
@@ -74,12 +74,12 @@ Public NotInheritable Class HttpRequestServer
                                     ctx.Response.OutputStream.Close()
                                     Interlocked.Decrement(_inFlight)
                                 End Try
-                            End Function, _listener.GetContext())
+                            End Sub, _listener.GetContext())
                     End While
                 Catch
                     ' Ignore ex.
                 End Try
-            End Function)
+            End Sub)
     End Sub
 
     ''' <summary>

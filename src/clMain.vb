@@ -93,7 +93,7 @@ Friend NotInheritable Class Startup
 
 
         ' The warning appears only when a path setting exists; with no setting nothing is shown.
-        If (Not IO.Directory.Exists(AppEnvironment.GetDataRootPath()) AndAlso (String.IsNullOrWhiteSpace(AppEnvironment.ReadSettingValue()) = False)) Then
+        If (Not IO.Directory.Exists(AppEnvironment.GetDataRootPath()) AndAlso Not String.IsNullOrWhiteSpace(AppEnvironment.ReadSettingValue())) Then
             XtraMessageBox.Show("il path configurato per la cartella dati risulta inacessibile. E' possibile ricofigurarlo da 'Impostazioni' nella schermata inziale. NB: Prova ad inserirlo a mano nel path prima di uscire dal programma!", "Attenzione", MessageBoxButtons.OK, MessageBoxIcon.Error)
             _configValid = False
 
@@ -281,7 +281,7 @@ Friend NotInheritable Class Startup
     Private Shared Sub UIThreadException(ByVal sender As Object, ByVal t As ThreadExceptionEventArgs)
         Dim result As DialogResult = DialogResult.Cancel
         Try
-            result = CInt(New clsErrorHandler(StringResources.GetString(-393303088), t.Exception).handleError(False))
+            result = New clsErrorHandler(StringResources.GetString(-393303088), t.Exception).handleError(False)
         Catch
             Try
                 result = XtraMessageBox.Show(StringResources.GetString(-393303114), StringResources.GetString(-393303183), System.Windows.Forms.MessageBoxButtons.AbortRetryIgnore, System.Windows.Forms.MessageBoxIcon.Hand)
